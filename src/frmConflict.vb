@@ -33,7 +33,7 @@ Friend Class frmConflict
             Me.Close()
         End Try
 	End Sub
-	Private Sub frmConflict_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub frmConflict_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		Try
             ' Only these two language values switch the banner and the icon.
             Dim Language As String = RegWertFrage("SOFTWARE\CRM Plugins\Outlook Plugin", "Language")

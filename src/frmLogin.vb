@@ -273,7 +273,7 @@ Public Class frmLogin
             modvtigerUtils.sMsgDlg("Load_Credentials - " & ex.Message)
         End Try
     End Sub
-    Private Sub Load_Data()
+    Friend Shared Sub Load_Data()
         Try
 
             If GetPref("Co-Folder") <> "" Or GetPref("Ta-Folder") = "" Or GetPref("Ca-Folder") = "" Then

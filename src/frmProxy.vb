@@ -17,7 +17,7 @@ Public Class frmProxy
         Catch ex As Exception
             ' Globals assigned before the failure keep their new values, and the dialog closes
             ' either way.
-            sMsgDlg("frmProxy OK_Click - " & ex.Message, vbOKOnly)
+            sMsgDlg("frmProxy OK_Click - " & ex.Message, 0)
             Me.Close()
         End Try
     End Sub
@@ -45,7 +45,7 @@ Public Class frmProxy
             Me.txtPUser.Text = gsVtPUser
             Me.txtPPW.Text = gsVtPPW
         Catch ex As Exception
-            sMsgDlg("frmProxy_Load - " & ex.Message, vbOKOnly)
+            sMsgDlg("frmProxy_Load - " & ex.Message, 0)
 
         End Try
 
