@@ -1,0 +1,53 @@
+Imports System.Linq
+Imports System.Reflection
+
+''' <summary>
+''' Answers the dialogs that the add-in opens while a test runs: each expected form is handed to
+''' its answer once it shows; every message box is recorded in Messages and closed.
+''' </summary>
+Public Module Ui
+    Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly Answers As New List(Of KeyValuePair(Of Type, Action(Of Form)))
+    Private ReadOnly Handled As New HashSet(Of Form)
+    <ThreadStatic> Private Ticker As Timer
+
+    Public Sub Expect(Of T As Form)(ByVal answer As Action(Of T))
+        Answers.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) answer(CType(f, T))))
+        Start()
+    End Sub
+
+    Public Sub Start()
+        If Ticker Is Nothing Then
+            Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+            Ticker = New Timer With {.Interval = 50}
+            AddHandler Ticker.Tick, AddressOf Tick
+            Ticker.Start()
+        End If
+    End Sub
+
+    Public Sub Reset()
+        Messages.Clear()
+        Answers.Clear()
+    End Sub
+
+    Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Handled.Contains(f) OrElse Not f.Visible Then Continue For
+            Dim answer As KeyValuePair(Of Type, Action(Of Form)) = Answers.FirstOrDefault(Function(a) a.Key.IsInstanceOfType(f))
+            If answer.Key IsNot Nothing Then
+                Handled.Add(f)
+                Answers.Remove(answer)
+                ' Runs after this tick, so that a dialog the answer opens gets its own ticks.
+                f.BeginInvoke(answer.Value, f)
+            ElseIf f.GetType().Name = "MessageBoxForm" Then
+                Handled.Add(f)
+                Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                f.DialogResult = DialogResult.OK
+            ElseIf f.Modal Then
+                Handled.Add(f)
+                Messages.Add("unexpected " & f.GetType().Name)
+                f.Close()
+            End If
+        Next
+    End Sub
+End Module
