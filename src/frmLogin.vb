@@ -164,9 +164,9 @@ Public Class frmLogin
             If My.Computer.FileSystem.DirectoryExists(modRegistry.RegWertFrage("SOFTWARE\CRM Plugins\Outlook Plugin", "User_Dir") & modvtigerUtils.PCUser) Then
                 Dim i As Integer = 0
                 For Each foldername As String In My.Computer.FileSystem.GetDirectories(modRegistry.RegWertFrage("SOFTWARE\CRM Plugins\Outlook Plugin", "User_Dir") & modvtigerUtils.PCUser)
-                    Dim folder As String = foldername.Substring(foldername.LastIndexOf("\") + 1)
+                    Dim folder As String = foldername.Substring(foldername.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
                     For Each userfolder As String In My.Computer.FileSystem.GetDirectories(foldername)
-                        Dim name As String = userfolder.Substring(userfolder.LastIndexOf("\") + 1) & " (" & folder & ")"
+                        Dim name As String = userfolder.Substring(userfolder.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1) & " (" & folder & ")"
                         ComboBox1.Items.Add(name)
                         ReDim Preserve arr_folder(i)
                         arr_folder(i) = userfolder

@@ -35,6 +35,8 @@ Public Module Ui
             If Handled.Contains(f) OrElse Not f.Visible Then Continue For
             Dim answer As KeyValuePair(Of Type, Action(Of Form)) = Answers.FirstOrDefault(Function(a) a.Key.IsInstanceOfType(f))
             If answer.Key IsNot Nothing Then
+                ' Waits until the form has loaded, as Load may pump messages before it is done.
+                If Not CBool(GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)) Then Continue For
                 Handled.Add(f)
                 Answers.Remove(answer)
                 ' Runs after this tick, so that a dialog the answer opens gets its own ticks.
