@@ -167,9 +167,9 @@ Imports System.Runtime.InteropServices
         Try
             'Documentation
             If RegWertFrage("SOFTWARE\CRM Plugins\Outlook Plugin", "Language") = "de_de" Then
-                System.Diagnostics.Process.Start(RegWertFrage("SOFTWARE\CRM Plugins\Outlook Plugin", "Install_Dir") & "\Documents\CRM_Outlook_Plugin-de.chm")
+                OpenWithDesktop(RegWertFrage("SOFTWARE\CRM Plugins\Outlook Plugin", "Install_Dir") & "\Documents\CRM_Outlook_Plugin-de.chm")
             Else
-                System.Diagnostics.Process.Start(RegWertFrage("SOFTWARE\CRM Plugins\Outlook Plugin", "Install_Dir") & "\Documents\CRM_Outlook_Plugin-eng.chm")
+                OpenWithDesktop(RegWertFrage("SOFTWARE\CRM Plugins\Outlook Plugin", "Install_Dir") & "\Documents\CRM_Outlook_Plugin-eng.chm")
             End If
         Catch excError As Exception
             MsgBox(excError.Message)

@@ -63,9 +63,9 @@ Public Class frmVAT
                         ' The browser page opens only after GetResponse returns. Error status
                         ' codes raise a WebException and go to the catch instead.
                         If modRegistry.RegWertFrage("SOFTWARE\CRM Plugins\Outlook Plugin", "Language") = "de_de" Then
-                            Process.Start("http://vendor.example/plugin/index_de.html")
+                            OpenWithDesktop("http://vendor.example/plugin/index_de.html")
                         Else
-                            Process.Start("http://vendor.example/plugin/index_us.html")
+                            OpenWithDesktop("http://vendor.example/plugin/index_us.html")
                         End If
 
                     Catch ex As Exception
@@ -79,9 +79,9 @@ Public Class frmVAT
                 End If
             ElseIf Me.TextBox1.Text = "" And Me.TextBox2.Text = "" Then
                 If modRegistry.RegWertFrage("SOFTWARE\CRM Plugins\Outlook Plugin", "Language") = "de_de" Then
-                    Process.Start("http://vendor.example/plugin/index_de_ust.html")
+                    OpenWithDesktop("http://vendor.example/plugin/index_de_ust.html")
                 Else
-                    Process.Start("http://vendor.example/plugin/index_us_ust.html")
+                    OpenWithDesktop("http://vendor.example/plugin/index_us_ust.html")
                 End If
                 Me.Close()
             ElseIf Not Me.TextBox1.Text = "" And Me.TextBox2.Text = "" Then

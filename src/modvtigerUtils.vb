@@ -125,6 +125,20 @@ Module modvtigerUtils
     End Sub
 #End Region
 
+#Region "Open with the desktop"
+    ''' <summary>
+    ''' Hands a file or an address to the desktop's opener. Mono's shell execute does not reach
+    ''' xdg-open, so outside Windows xdg-open is called directly.
+    ''' </summary>
+    Public Sub OpenWithDesktop(ByVal sTarget As String)
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+            System.Diagnostics.Process.Start(sTarget)
+        Else
+            System.Diagnostics.Process.Start("xdg-open", """" & sTarget.Replace("\", "/") & """")
+        End If
+    End Sub
+#End Region
+
 #Region "Function Gets User Folder from Registry"
     Public Function sGetZohoUserFldr() As String
         '-- We will return empty string if folder does not exist

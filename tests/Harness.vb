@@ -14,7 +14,7 @@ Imports Outlook = Microsoft.Office.Interop.Outlook
 Public Class Harness
     Implements IDisposable
 
-    Public Shared ReadOnly Bin As String = AppDomain.CurrentDomain.BaseDirectory
+    Public Shared ReadOnly Bin As String = Path.GetDirectoryName(GetType(Harness).Assembly.Location)
     Public ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "sydaNor-" & Guid.NewGuid().ToString("N"))
     Public ReadOnly Store As String = Path.Combine(Dir, "outlook.xml")
     Public ReadOnly CrmData As String = Path.Combine(Dir, "crm.xml")
@@ -126,6 +126,7 @@ Public Class Harness
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Ui.DisposeForms()
         _crm.Kill()
         _crm.WaitForExit()
         Directory.Delete(Dir, True)

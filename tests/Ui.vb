@@ -9,6 +9,7 @@ Public Module Ui
     Public ReadOnly Messages As New List(Of String)
     Private ReadOnly Answers As New List(Of KeyValuePair(Of Type, Action(Of Form)))
     Private ReadOnly Handled As New HashSet(Of Form)
+    Private ReadOnly Seen As New HashSet(Of Form)
     <ThreadStatic> Private Ticker As Timer
 
     Public Sub Expect(Of T As Form)(ByVal answer As Action(Of T))
@@ -30,8 +31,21 @@ Public Module Ui
         Answers.Clear()
     End Sub
 
+    ''' <summary>
+    ''' Disposes the forms the add-in left undisposed, as Mono's finalizer of a form can fail once
+    ''' its fonts are gone.
+    ''' </summary>
+    Public Sub DisposeForms()
+        For Each f As Form In Seen.Union(Application.OpenForms.Cast(Of Form)()).ToList()
+            If Not f.IsDisposed Then f.Dispose()
+        Next
+        Seen.Clear()
+        Handled.Clear()
+    End Sub
+
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            Seen.Add(f)
             If Handled.Contains(f) OrElse Not f.Visible Then Continue For
             Dim answer As KeyValuePair(Of Type, Action(Of Form)) = Answers.FirstOrDefault(Function(a) a.Key.IsInstanceOfType(f))
             If answer.Key IsNot Nothing Then
