@@ -48,9 +48,10 @@ Public Module Ui
             Seen.Add(f)
             If Handled.Contains(f) OrElse Not f.Visible Then Continue For
             Dim answer As KeyValuePair(Of Type, Action(Of Form)) = Answers.FirstOrDefault(Function(a) a.Key.IsInstanceOfType(f))
+            ' A form is answered once it has loaded, as Load may pump messages before it is done.
+            Dim loaded As Boolean = CBool(GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
             If answer.Key IsNot Nothing Then
-                ' Waits until the form has loaded, as Load may pump messages before it is done.
-                If Not CBool(GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)) Then Continue For
+                If Not loaded Then Continue For
                 Handled.Add(f)
                 Answers.Remove(answer)
                 ' Runs after this tick, so that a dialog the answer opens gets its own ticks.
@@ -59,7 +60,7 @@ Public Module Ui
                 Handled.Add(f)
                 Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
                 f.DialogResult = DialogResult.OK
-            ElseIf f.Modal Then
+            ElseIf f.Modal AndAlso loaded Then
                 Handled.Add(f)
                 Messages.Add("unexpected " & f.GetType().Name)
                 f.Close()
