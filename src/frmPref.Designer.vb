@@ -53,7 +53,7 @@ Partial Class frmPref
         '
         Me.TabControl1.Location = New System.Drawing.Point(12, 12)
         Me.TabControl1.Name = "TabControl1"
-        Me.TabControl1.Size = New System.Drawing.Size(376, 200)
+        Me.TabControl1.Size = New System.Drawing.Size(376, 230)
         Me.TabControl1.TabIndex = 0
         Me.TabControl1.Controls.Add(Me.TabPage1)
         Me.TabControl1.Controls.Add(Me.TabPage2)
@@ -247,7 +247,7 @@ Partial Class frmPref
         '
         'Button1
         '
-        Me.Button1.Location = New System.Drawing.Point(232, 220)
+        Me.Button1.Location = New System.Drawing.Point(232, 250)
         Me.Button1.Name = "Button1"
         Me.Button1.Size = New System.Drawing.Size(75, 23)
         Me.Button1.TabIndex = 22
@@ -256,7 +256,7 @@ Partial Class frmPref
         '
         'Button2
         '
-        Me.Button2.Location = New System.Drawing.Point(313, 220)
+        Me.Button2.Location = New System.Drawing.Point(313, 250)
         Me.Button2.Name = "Button2"
         Me.Button2.Size = New System.Drawing.Size(75, 23)
         Me.Button2.TabIndex = 23
@@ -269,7 +269,7 @@ Partial Class frmPref
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.CancelButton = Me.Button2
-        Me.ClientSize = New System.Drawing.Size(400, 255)
+        Me.ClientSize = New System.Drawing.Size(400, 285)
         Me.Controls.Add(Me.TabControl1)
         Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.Button2)
