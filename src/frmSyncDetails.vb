@@ -794,34 +794,34 @@ Friend Class frmSyncDetails
                     If e.UserState(5) = "True" Then
                         ' A Skip="True" already stored in the mapping file is replayed through the
                         ' toggle. The row then starts red with the ignore label, and hash_table
-                        ' holds its original text. GetLastRow(None) is the index of the last row
-                        ' in the grid.
-                        DoOlSelection(Me.FlxGrdOl.Rows.GetLastRow(DataGridViewElementStates.None))
+                        ' holds its original text. Rows.Count - 1 is the index of the last row
+                        ' in the grid (Mono answers -1 to GetLastRow(None), .NET the last row).
+                        DoOlSelection(Me.FlxGrdOl.Rows.Count - 1)
                     End If
                 Case 13 To 15
                     Me.FlxGrdOl.Rows.Add(New Object() {howerror, e.UserState(0), e.UserState(1), e.UserState(2), e.UserState(3)})
                     If e.UserState(4) = "True" Then
-                        DoOlSelection(Me.FlxGrdOl.Rows.GetLastRow(DataGridViewElementStates.None))
+                        DoOlSelection(Me.FlxGrdOl.Rows.Count - 1)
                     End If
                 Case 16 To 18
                     Me.FlxGrdOl.Rows.Add(New Object() {howerror, e.UserState(0), e.UserState(1), e.UserState(2), e.UserState(3)})
                     If e.UserState(4) = "True" Then
-                        DoOlSelection(Me.FlxGrdOl.Rows.GetLastRow(DataGridViewElementStates.None))
+                        DoOlSelection(Me.FlxGrdOl.Rows.Count - 1)
                     End If
                 Case 1 To 3
                     Me.FlxGrdVt.Rows.Add(New Object() {howerror, e.UserState(0) & " " & e.UserState(1), e.UserState(2), e.UserState(3), e.UserState(4)})
                     If e.UserState(5) = "True" Then
-                        DoVtSelection(Me.FlxGrdVt.Rows.GetLastRow(DataGridViewElementStates.None))
+                        DoVtSelection(Me.FlxGrdVt.Rows.Count - 1)
                     End If
                 Case 4 To 6
                     Me.FlxGrdVt.Rows.Add(New Object() {howerror, e.UserState(0), e.UserState(1), e.UserState(2), e.UserState(3)})
                     If e.UserState(4) = "True" Then
-                        DoVtSelection(Me.FlxGrdVt.Rows.GetLastRow(DataGridViewElementStates.None))
+                        DoVtSelection(Me.FlxGrdVt.Rows.Count - 1)
                     End If
                 Case 7 To 9
                     Me.FlxGrdVt.Rows.Add(New Object() {howerror, e.UserState(0), e.UserState(1), e.UserState(2), e.UserState(3)})
                     If e.UserState(4) = "True" Then
-                        DoVtSelection(Me.FlxGrdVt.Rows.GetLastRow(DataGridViewElementStates.None))
+                        DoVtSelection(Me.FlxGrdVt.Rows.Count - 1)
                     End If
             End Select
 

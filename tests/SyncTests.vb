@@ -102,24 +102,37 @@ Public Class SyncTests
         End Using
     End Sub
 
+    ' A contact sync whose details, once filled, get the answer before they are closed.
+    Private Shared Sub SyncThroughDetails(ByVal h As Harness, ByVal answer As Action(Of frmSyncDetails))
+        Ui.Expect(Of frmSyncDetails)(Sub(f)
+                                         Do Until f.Button3.Enabled
+                                             Application.DoEvents()
+                                         Loop
+                                         answer(f)
+                                         f.Button1.PerformClick()
+                                     End Sub)
+        Ui.Expect(Of frmSyncStatus)(Sub(f)
+                                        f.cmdViewDetails.PerformClick()
+                                        f.cmdAccept.PerformClick()
+                                    End Sub)
+        h.MenuItem(4).Execute()
+    End Sub
+
     <Fact>
-    Public Sub ItemsSkippedInTheDetailsAreNotSynced()
+    Public Sub ItemsSkippedInTheDetailsAreNotSyncedAndStaySkipped()
         Using h As New Harness
             h.Login()
-            Ui.Expect(Of frmSyncDetails)(Sub(f)
-                                             Do Until f.Button3.Enabled
-                                                 Application.DoEvents()
-                                             Loop
-                                             f.Button3.PerformClick()
-                                             f.Button1.PerformClick()
-                                         End Sub)
-            Ui.Expect(Of frmSyncStatus)(Sub(f)
-                                            f.cmdViewDetails.PerformClick()
-                                            f.cmdAccept.PerformClick()
-                                        End Sub)
-            h.MenuItem(4).Execute()
+            SyncThroughDetails(h, Sub(f) f.Button3.PerformClick())
             Assert.Equal({"Berg", "Dahl"}, Texts(h.CrmRecords("contactitems"), "lastname"))
             Assert.Equal({"Berg", "Dahl", "Fries", "Hahn"}, Texts(h.StoreItems("ContactItem"), "LastName"))
+
+            Ui.Messages.Clear()
+            Dim shown As String() = Nothing
+            SyncThroughDetails(h, Sub(f) shown = f.FlxGrdVt.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("Name1").Value)).ToArray())
+            Assert.Equal({"Ignore"}, shown)
+            Assert.Empty(Ui.Messages)
+            Assert.Equal({"Berg", "Dahl"}, Texts(h.CrmRecords("contactitems"), "lastname"))
         End Using
     End Sub
+
 End Class
