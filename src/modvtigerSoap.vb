@@ -4,14 +4,15 @@ Imports System.Xml
 ''' <summary>
 ''' Client of the CRM's SOAP service at gsVtUrl. Every call posts one SOAP 1.1 request through the
 ''' proxy in gsVtProxy, with the htaccess credentials when they are set, and reads the return
-''' element of the reply. A call that fails is logged and gives the empty value its caller tests
-''' for: "" or False.
+''' element of the reply. A call that cannot reach the server or gets an HTTP error is logged and
+''' thrown on to its caller; a reply without a return element gives "" or False.
 ''' </summary>
 Module modvtigerSoap
     Private Const SOAP_ENV As String = "http://schemas.xmlsoap.org/soap/envelope/"
     Private Const SOAP_NS As String = "urn:outlook"
 
-    ' sParams holds name and value in turn. Returns the reply's operation element, or Nothing.
+    ' sParams holds name and value in turn. Returns the reply's operation element, or Nothing when
+    ' the reply has no body element.
     Private Function oCallSoap(ByVal sOperation As String, ByVal ParamArray sParams() As String) As XmlElement
         Try
             Dim oXMLDoc As New XmlDocument
@@ -51,7 +52,7 @@ Module modvtigerSoap
             Return CType(oReply.SelectSingleNode("/soap:Envelope/soap:Body/*", oNsManager), XmlElement)
         Catch ex As Exception
             LogTheMessage("modvtigerSoap " & sOperation & " - " & ex.Message)
-            Return Nothing
+            Throw
         End Try
     End Function
 

@@ -28,18 +28,21 @@ Public Class LoginTests
     End Sub
 
     <Fact>
-    Public Sub EmptyFieldsAndAWrongPasswordAreRefused()
+    Public Sub EmptyFieldsAWrongPasswordAndAnUnreachableServerAreRefused()
         Using h As New Harness
+            Dim nowhere As String = "127.0.0.1:" & Harness.FreePort()
             Ui.Expect(Of frmLogin)(Sub(f)
                                        f.cmdOk.PerformClick()
                                        f.ComboBox1.Text = "admin"
                                        f.txtVtigerPwd.Text = "wrong"
                                        f.txtVtigerUrl.Text = h.Url
                                        f.cmdOk.PerformClick()
+                                       f.txtVtigerUrl.Text = nowhere
+                                       f.cmdOk.PerformClick()
                                        f.cmdCancel.PerformClick()
                                    End Sub)
             h.MenuItem(1).Execute()
-            Assert.Equal({"Please fill in the following fields:" & vbCrLf & "1. User Name 2. Password", "Wrong user name or password."}, Ui.Messages.Skip(1))
+            Assert.Equal({"Please fill in the following fields:" & vbCrLf & "1. User Name 2. Password", "Wrong user name or password.", "The connection to the CRM server failed (" & nowhere & ")"}, Ui.Messages.Skip(1))
             Assert.False(LoggedIn)
             Assert.False(h.MenuItem(3).Enabled)
         End Using
@@ -102,7 +105,7 @@ Public Class LoginTests
             ' Calls to this machine never take a proxy, so the CRM here is one the proxy alone answers.
             gsVtUrl = New Uri("http://crm.example/vtigerservice.php?service=outlook")
 
-            Assert.Equal("", sVtSoLogin("admin", "admin", "1.540.001"))
+            Assert.Throws(Of WebException)(Function() sVtSoLogin("admin", "admin", "1.540.001"))
             server.Join(10000)
             proxy.Stop()
             Assert.Equal("http://127.0.0.1:" & proxyPort, gsVtProxy)
@@ -120,18 +123,16 @@ Public Class LoginTests
                                           f.Button1.PerformClick()
                                       End Sub)
             Ui.Expect(Of frmLogin)(Sub(f)
-                                       f.bhtaccess.PerformClick()
                                        f.ComboBox1.Text = "admin"
                                        f.txtVtigerPwd.Text = "admin"
                                        f.txtVtigerUrl.Text = h.Url
                                        f.cmdOk.PerformClick()
+                                       f.bhtaccess.PerformClick()
+                                       f.cmdOk.PerformClick()
                                    End Sub)
             h.MenuItem(1).Execute()
+            Assert.Equal({"The connection to the CRM server failed (" & h.Url & ")", "Logged in to the CRM."}, Ui.Messages.Skip(1))
             Assert.True(LoggedIn)
-
-            gsCredentialsUser = ""
-            gsCredentialsPW = ""
-            Assert.Equal("", sVtSoLogin("admin", "admin", "1.540.001"))
         End Using
     End Sub
 End Class

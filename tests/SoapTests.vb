@@ -60,7 +60,7 @@ Public Class SoapTests
             Assert.True(bAddEmailAttachment(emailId, "\offer.txt", "T2ZmZXI=", "5", ""))
             Dim filed As XmlElement = CType(h.CrmRecords("emailitems")(0), XmlElement)
             Assert.Equal({emailId, "1", "Offer", "\offer.txt", "T2ZmZXI="}, {filed.GetAttribute("crmid"), filed.GetAttribute("parentid"), filed("subject").InnerText, filed("attachment").GetAttribute("filename"), filed("attachment").InnerText})
-            Assert.Equal("", sAddMessageToContact("admin", "999", mail))
+            Assert.Throws(Of Net.WebException)(Function() sAddMessageToContact("admin", "999", mail))
         End Using
     End Sub
 End Class

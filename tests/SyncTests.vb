@@ -135,4 +135,13 @@ Public Class SyncTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ASyncThatCannotReachTheCrmSaysSo()
+        Using h As New Harness
+            h.Login()
+            gsVtUrl = New Uri("http://127.0.0.1:" & Harness.FreePort() & "/vtigerservice.php?service=outlook")
+            h.MenuItem(4).Execute()
+            Assert.StartsWith("sGetvTigerContacts - ", Ui.Messages.Last())
+        End Using
+    End Sub
 End Class
