@@ -99,9 +99,14 @@ Imports System.Runtime.InteropServices
             ' Initialize evaluation monitor
             Dim _evalMonitor As New Infralution.Licensing.RegistryEvaluationMonitor("quasarixOLPlugin")
 
-            ' Assigned last inside the Try. If any earlier step throws, the Catch skips this and
-            ' oOlApp stays unset.
+            ' Assigned after the bars inside the Try. If any earlier step throws, the Catch skips
+            ' this and oOlApp stays unset.
             oOlApp = applicationObject
+
+            ' The first stored login logs in now when it is marked "Log in automatically".
+            Using frmAutoLogin As New frmLogin
+                frmAutoLogin.DoAutoLogin()
+            End Using
 
         Catch excError As Exception
             ' Any exception here aborts the remaining startup steps. The add-in stays loaded with

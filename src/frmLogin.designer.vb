@@ -137,7 +137,6 @@ Partial Class frmLogin
         Me.Check2.TabIndex = 9
         Me.Check2.Text = "automatischer Login?"
         Me.Check2.UseVisualStyleBackColor = True
-        Me.Check2.Visible = False
         '
         'BProxy
         '

@@ -215,6 +215,7 @@ Public Class frmLogin
         Try
             shownext = False
             frmLogin_Load(Nothing, Nothing)
+            If Not Check2.Checked Then Exit Sub
             OK_Click(Nothing, Nothing)
             modvtigerUtils.LoggedIn = True
             modvtigerUtils.buttonOne.Enabled = True
@@ -269,6 +270,7 @@ Public Class frmLogin
             gsCredentialsUser = GetPref("HTUser")
             gsCredentialsPW = x.DecryptData(GetPref("HTPW"))
             Check1.CheckState = CheckState.Checked
+            Check2.Checked = (GetPref("Auto") = "True")
         Catch ex As Exception
             modvtigerUtils.sMsgDlg("Load_Credentials - " & ex.Message)
         End Try

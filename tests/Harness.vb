@@ -19,8 +19,7 @@ Public Class Harness
     Public ReadOnly Store As String = Path.Combine(Dir, "outlook.xml")
     Public ReadOnly CrmData As String = Path.Combine(Dir, "crm.xml")
     Public ReadOnly Port As Integer = FreePort()
-    Public ReadOnly OutlookApp As Outlook.Application
-    Public ReadOnly AddIn As New Connect
+    Public OutlookApp As Outlook.Application
     Private ReadOnly _crm As Process
 
     Shared Sub New()
@@ -43,10 +42,16 @@ Public Class Harness
         Ui.Reset()
         Ui.Start()
         ResetGlobals()
+        Load()
+    End Sub
+
+    ''' <summary>Outlook's start: a fresh Outlook on the store loads a fresh add-in.</summary>
+    Public Sub Load()
         OutlookApp = New Outlook.Application(Store)
         Dim custom As Array = New Object() {}
-        AddIn.OnConnection(OutlookApp, Extensibility.ext_ConnectMode.ext_cm_Startup, Nothing, custom)
-        AddIn.OnStartupComplete(custom)
+        Dim addIn As New Connect
+        addIn.OnConnection(OutlookApp, Extensibility.ext_ConnectMode.ext_cm_Startup, Nothing, custom)
+        addIn.OnStartupComplete(custom)
     End Sub
 
     ' The add-in's state lives in module fields; each test starts from a fresh load.
@@ -81,12 +86,13 @@ Public Class Harness
     End Property
 
     ''' <summary>Logs in as the sample user through the login dialog, saving the login.</summary>
-    Public Sub Login(Optional ByVal password As String = "admin")
+    Public Sub Login(Optional ByVal password As String = "admin", Optional ByVal auto As Boolean = False)
         Ui.Expect(Of frmLogin)(Sub(f)
                                    f.ComboBox1.Text = "admin"
                                    f.txtVtigerPwd.Text = password
                                    f.txtVtigerUrl.Text = Url
                                    f.Check1.Checked = True
+                                   f.Check2.Checked = auto
                                    f.cmdOk.PerformClick()
                                End Sub)
         MenuItem(1).Execute()

@@ -135,4 +135,30 @@ Public Class LoginTests
             Assert.True(LoggedIn)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AStoredLoginMarkedAutomaticLogsInAtStartAndOnlyThen()
+        Using h As New Harness
+            h.Login(auto:=True)
+            h.MenuItem(2).Execute()
+            Ui.Messages.Clear()
+            h.Load()
+            Assert.Equal({"COM/ActiveX support is not implemented"}, Ui.Messages)
+            Assert.True(LoggedIn)
+            Assert.Equal({True, True, True, True, True}, {3, 4, 5, 6}.Select(Function(n) h.MenuItem(n).Enabled).Concat({h.ToolbarButton().Enabled}))
+
+            Dim storedAuto As Boolean
+            Ui.Expect(Of frmLogin)(Sub(f)
+                                       storedAuto = f.Check2.Checked
+                                       f.Check2.Checked = False
+                                       f.cmdOk.PerformClick()
+                                   End Sub)
+            h.MenuItem(1).Execute()
+            h.MenuItem(2).Execute()
+            h.Load()
+            Assert.True(storedAuto)
+            Assert.False(LoggedIn)
+            Assert.Equal({False, False, False, False, False}, {3, 4, 5, 6}.Select(Function(n) h.MenuItem(n).Enabled).Concat({h.ToolbarButton().Enabled}))
+        End Using
+    End Sub
 End Class
