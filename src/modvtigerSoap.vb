@@ -4,8 +4,8 @@ Imports System.Xml
 ''' <summary>
 ''' Client of the CRM's SOAP service at gsVtUrl. Every call posts one SOAP 1.1 request through the
 ''' proxy in gsVtProxy, with the htaccess credentials when they are set, and reads the return
-''' element of the reply. A call that cannot reach the server or gets an HTTP error is logged and
-''' thrown on to its caller; a reply without a return element gives "" or False.
+''' element of the reply. A call that cannot reach the server or gets an HTTP error is logged, once
+''' a log file is set, and thrown on to its caller; a reply without a return element gives "" or False.
 ''' </summary>
 Module modvtigerSoap
     Private Const SOAP_ENV As String = "http://schemas.xmlsoap.org/soap/envelope/"
@@ -51,7 +51,7 @@ Module modvtigerSoap
             oNsManager.AddNamespace("soap", SOAP_ENV)
             Return CType(oReply.SelectSingleNode("/soap:Envelope/soap:Body/*", oNsManager), XmlElement)
         Catch ex As Exception
-            LogTheMessage("modvtigerSoap " & sOperation & " - " & ex.Message)
+            If gsVtUserLogFile <> "" Then LogTheMessage("modvtigerSoap " & sOperation & " - " & ex.Message)
             Throw
         End Try
     End Function

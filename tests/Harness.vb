@@ -58,7 +58,7 @@ Public Class Harness
     Private Sub ResetGlobals()
         LoggedIn = False
         pref_path = ""
-        gsVtUserLogFile = Path.Combine(Dir, "before-login.log")
+        gsVtUserLogFile = ""
         gsVtProxy = "" : gsVtPUser = "" : gsVtPPW = ""
         gsCredentialsUser = "" : gsCredentialsPW = ""
         gsCntsSyncFolderId = "" : gsTaskSyncFolderId = "" : gsClndrSyncFolderId = ""
