@@ -18,14 +18,14 @@ Module INIAccess
             If Not xNode Is Nothing Then
                 INIRead = xNode.InnerText
             Else
-                INIRead = ""
+                INIRead = DefaultValue
 
             End If
 
         Catch ex As Exception
-            ' Failures show a message and return an empty string instead of propagating.
+            ' Failures show a message and return the default value instead of propagating.
             MsgBox("InIRead: " & ex.Message)
-            INIRead = ""
+            INIRead = DefaultValue
         End Try
     End Function
 

@@ -50,6 +50,7 @@ Public Class frmLogin
                 modPref.pref_path = modRegistry.RegWertFrage("SOFTWARE\CRM Plugins\Outlook Plugin", "User_Dir") & modvtigerUtils.PCUser & checkuri & "\" & username & "\"
 
                 DoUserConfiguration(username)
+                If Not gsLoginSuccess Then Exit Sub
 
                 If (Check1.Checked) Then
 
@@ -98,9 +99,7 @@ Public Class frmLogin
                 If shownext Then modvtigerUtils.sMsgDlg(modLang.Login_LogM2)
 
                 Me.Close()
-                If shownext Then
-                    LoggedIn = True
-                End If
+                LoggedIn = True
                 modvtigerUtils.LogTheMessage(modLang.Login_LogM2)
 
             ElseIf Trim(sRetVal) = "VERSION" Then
@@ -132,11 +131,12 @@ Public Class frmLogin
             gsVtUserId = sVtigerUserId
             gsLoginSuccess = True
             logintrue = True
-            InitPrefFile(pref_path)
+            If InitPrefFile(pref_path) = "" Then Throw New Exception()
 
             LogTheMessage(modLang.Login_LogM4)
 
         Catch ex As Exception
+            gsLoginSuccess = False
             If modLang.Login_LogM3 <> "" Then modvtigerUtils.sMsgDlg(modLang.Login_LogM3)
         End Try
 
@@ -217,7 +217,6 @@ Public Class frmLogin
             frmLogin_Load(Nothing, Nothing)
             If Not Check2.Checked Then Exit Sub
             OK_Click(Nothing, Nothing)
-            modvtigerUtils.LoggedIn = True
             modvtigerUtils.buttonOne.Enabled = True
 
         Catch ex As Exception
@@ -237,12 +236,14 @@ Public Class frmLogin
     Private Sub BProxy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BProxy.Click
         Dim f As frmProxy = New frmProxy()
         f.ShowDialog()
+        f.Dispose()
 
     End Sub
 
     Private Sub bhtaccess_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bhtaccess.Click
         Dim f As frmHTAccess = New frmHTAccess()
         f.ShowDialog()
+        f.Dispose()
     End Sub
 
     Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
@@ -278,11 +279,14 @@ Public Class frmLogin
     Friend Shared Sub Load_Data()
         Try
 
-            If GetPref("Co-Folder") <> "" Or GetPref("Ta-Folder") = "" Or GetPref("Ca-Folder") = "" Then
+            If GetPref("Co-Folder") <> "" Or GetPref("Ta-Folder") <> "" Or GetPref("Ca-Folder") <> "" Then
                 gsCntsSyncFolderId = GetPref("Co-Folder")
                 gsTaskSyncFolderId = GetPref("Ta-Folder")
                 gsClndrSyncFolderId = GetPref("Ca-Folder")
             Else
+                gsCntsSyncFolderId = ""
+                gsTaskSyncFolderId = ""
+                gsClndrSyncFolderId = ""
                 gsCntsSyncFolder = oOlApp.GetNamespace("MAPI").GetDefaultFolder(Outlook.OlDefaultFolders.olFolderContacts).FolderPath
                 gsTaskSyncFolder = oOlApp.GetNamespace("MAPI").GetDefaultFolder(Outlook.OlDefaultFolders.olFolderTasks).FolderPath
                 gsClndrSyncFolder = oOlApp.GetNamespace("MAPI").GetDefaultFolder(Outlook.OlDefaultFolders.olFolderCalendar).FolderPath

@@ -46,9 +46,9 @@ Module modPref
                     ' Empty lines and one-character lines are skipped.
                     If Trim(line).Length > 1 Then
 
-                        If Trim(line).Substring(0, 1) = "[" And Trim(line).Substring(line.Length - 1, 1) = "]" Then
+                        If Trim(line).Substring(0, 1) = "[" And Trim(line).Substring(Trim(line).Length - 1, 1) = "]" Then
                             ' Section heading
-                            Dim sectionName As String = Trim(line).Substring(1, line.Length - 2)
+                            Dim sectionName As String = Trim(line).Substring(1, Trim(line).Length - 2)
                             ' Create new Element
                             oXMLPrefElement = oXMLDoc.CreateElement(sectionName)
                             ' Append to root
@@ -87,14 +87,15 @@ Module modPref
 
                 InitPrefFile = path & PREF_FILE_NAME
             Catch ex As Exception
+                If Not SReader Is Nothing Then SReader.Close()
                 sMsgDlg("InitPrefFile1: " & ex.Message, 0)
                 ' On failure the INI file is kept, unless the failure happened after the delete.
                 Return ""
             End Try
         Else
             Try
-                ' This does nothing if the folder already exists.
-                My.Computer.FileSystem.CreateDirectory(path)
+                ' This does nothing if the folder already exists. An empty path is the current directory.
+                If path <> "" Then My.Computer.FileSystem.CreateDirectory(path)
                 Dim SWriter As System.IO.StreamWriter
                 SWriter = My.Computer.FileSystem.OpenTextFileWriter(path & PREF_FILE_NAME, False)
                 ' These are the default preferences: Conflict is 0, the three flags are False, and

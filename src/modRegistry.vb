@@ -39,6 +39,6 @@ Module modRegistry
         Else
             RegWertFrage = ""
         End If
-        regkey.Close()
+        If Not regkey2 Is Nothing Then regkey2.Close()
     End Function
 End Module

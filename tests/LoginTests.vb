@@ -68,6 +68,23 @@ Public Class LoginTests
     End Sub
 
     <Fact>
+    Public Sub AStoredLoginOfTheOldIndentedFormatIsMigrated()
+        Using h As New Harness
+            Directory.CreateDirectory(UserDir(h))
+            File.WriteAllLines(Path.Combine(UserDir(h), "Pref.ini"), {" [Preferences] ", "  URL=http://" & h.Url & "  ", "  Auto=False"})
+            Dim shown As String = Nothing
+            Ui.Expect(Of frmLogin)(Sub(f)
+                                       shown = f.txtVtigerUrl.Text
+                                       f.cmdCancel.PerformClick()
+                                   End Sub)
+            h.MenuItem(1).Execute()
+            Assert.Equal("http://" & h.Url, shown)
+            Assert.Equal({"COM/ActiveX support is not implemented"}, Ui.Messages)
+            Assert.False(File.Exists(Path.Combine(UserDir(h), "Pref.ini")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheProxyDialogRoutesEveryCallThroughTheProxy()
         Using h As New Harness
             Dim proxy As New TcpListener(IPAddress.Loopback, 0)
@@ -159,6 +176,24 @@ Public Class LoginTests
             Assert.True(storedAuto)
             Assert.False(LoggedIn)
             Assert.Equal({False, False, False, False, False}, {3, 4, 5, 6}.Select(Function(n) h.MenuItem(n).Enabled).Concat({h.ToolbarButton().Enabled}))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnAutomaticLoginThatFailsLeavesTheAddInLoggedOut()
+        Using h As New Harness
+            h.Login(auto:=True)
+            h.MenuItem(2).Execute()
+            Dim pref As New XmlDocument
+            pref.Load(Path.Combine(UserDir(h), "Pref.xml"))
+            Dim nowhere As String = "http://127.0.0.1:" & Harness.FreePort()
+            pref.SelectSingleNode("//URL").InnerText = nowhere
+            pref.Save(Path.Combine(UserDir(h), "Pref.xml"))
+            Ui.Messages.Clear()
+            h.Load()
+            Assert.Equal({"COM/ActiveX support is not implemented", "The connection to the CRM server failed (" & nowhere & ")"}, Ui.Messages)
+            Assert.False(LoggedIn)
+            Assert.False(h.MenuItem(3).Enabled)
         End Using
     End Sub
 End Class

@@ -49,6 +49,32 @@ Public Class MenuTests
     End Sub
 
     <Fact>
+    Public Sub TaskAndCalendarFoldersWithoutAContactsFolderAreUsed()
+        Using h As New Harness
+            h.Login()
+            Ui.Expect(Of frmPref)(Sub(f)
+                                      f.TabControl1.SelectedTab = f.TabPage2
+                                      f.Button4.PerformClick()
+                                      f.Button5.PerformClick()
+                                      f.Button1.PerformClick()
+                                  End Sub)
+            For i As Integer = 1 To 2
+                Ui.Expect(Of Form)(Sub(f)
+                                       f.Controls.OfType(Of ListBox)().Single().SelectedItem = "\\Personal Folders\Project Contacts"
+                                       CType(f.AcceptButton, Button).PerformClick()
+                                   End Sub)
+            Next
+            h.MenuItem(3).Execute()
+
+            Ui.Expect(Of frmSyncStatus)(Sub(f) f.cmdAccept.PerformClick())
+            h.MenuItem(5).Execute()
+            Dim store As New XmlDocument
+            store.Load(h.Store)
+            Assert.Equal(2, store.SelectNodes("//Folder[@Name='Project Contacts']/TaskItem").Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DocumentationOpensTheHelpFile()
         Using h As New Harness
             ' The help file is compiled into the add-in's own build folder.
