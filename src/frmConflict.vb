@@ -105,10 +105,10 @@ Friend Class frmConflict
             For jindex As Integer = 0 To flxGrdConflict.RowCount - 1
                 If flxGrdConflict.Rows(jindex).Cells(1).Value <> flxGrdConflict.Rows(jindex).Cells(2).Value Then
                     ' Rows with an empty side stay uncolored, and saving then keeps whichever side
-                    ' is filled.
+                    ' is filled. Otherwise the side that the conflict setting chose is green.
                     If flxGrdConflict.Rows(jindex).Cells(1).Value <> "" And flxGrdConflict.Rows(jindex).Cells(2).Value <> "" Then
-                        flxGrdConflict.Rows(jindex).Cells(1).Style.ForeColor = Color.Green
-                        flxGrdConflict.Rows(jindex).Cells(2).Style.ForeColor = Color.Red
+                        flxGrdConflict.Rows(jindex).Cells(1).Style.ForeColor = If(optCnflct1.Checked, Color.Red, Color.Green)
+                        flxGrdConflict.Rows(jindex).Cells(2).Style.ForeColor = If(optCnflct1.Checked, Color.Green, Color.Red)
                     End If
                 End If
 

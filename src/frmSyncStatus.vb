@@ -406,6 +406,7 @@ SkipItem3:
             form_Sync.Close()
             Return True
         Catch ex As Exception
+            If Not form_Sync Is Nothing Then form_Sync.Close()
             If ex.Message <> "" Then
                 sMsgDlg("new_SyncMain - " & ex.Message, 0)
                 LogTheMessage("new_SyncMain - " & ex.Message)
@@ -422,6 +423,7 @@ SkipItem3:
     ''' from every later query.
     ''' </summary>
     Private Sub Do_Sync(ByVal sSyncModule As String)
+        Dim form_Sync As New frmSync
         Try
             Dim strNew As String = ""
             Dim strModVt As String = ""
@@ -465,7 +467,6 @@ SkipItem3:
             ' Without it, entries that were never marked would be left out.
             iTotal = nodSync.SelectNodes(nodename2 & "[@OLStatus='New' and (@Skip!='True' or not(@Skip))]").Count
 
-            Dim form_Sync As New frmSync
             form_Sync.PrgBarSync.Maximum = iTotal
             form_Sync.PrgBarSync.Value = 0
             form_Sync.lblSynStatus.Text = strDel
@@ -749,12 +750,14 @@ SkipItem3:
                 End Select
                 form_Sync.PrgBarSync.Value += 1
             Next
-            form_Sync.Hide()
+            form_Sync.Close()
 
-            ' The file is saved only after every pass finishes. An exception jumps past this line,
-            ' so the stored file keeps its previous content and the in-memory Sync marks are lost.
+            ' The file is saved once every pass has finished, or once one has failed, so the ids
+            ' and Sync marks set so far are kept and those items are not created again.
             mappingFile.Save(pref_path & "\mapolcrm.xml")
         Catch ex As Exception
+            form_Sync.Close()
+            mappingFile.Save(pref_path & "\mapolcrm.xml")
             sMsgDlg("Do_Sync - " & ex.Message, 0)
             LogTheMessage("Do_Sync - " & ex.Message)
         End Try

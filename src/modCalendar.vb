@@ -10,6 +10,7 @@ Module modCalendar
     ''' appointment. It returns "" on any exception.
     ''' </summary>
     Public Function sGetOlCalendars() As String
+        Dim frmSync As frmSync = Nothing
         Try
             'outlook versions 2002, 2007
             Dim CalFld As Outlook.MAPIFolder
@@ -48,7 +49,7 @@ Module modCalendar
 
             If CalItems.Count > 0 Then
                 'Show  ProgressBar
-                Dim frmSync As New frmSync
+                frmSync = New frmSync
                 frmSync.Show()
                 frmSync.PrgBarSync.Minimum = 0
                 ' Maximum is Count + 1, so with 10 items the bar ends at 10 of 11. The check below
@@ -138,6 +139,7 @@ Module modCalendar
             ' element.
             Return (xDoc.OuterXml)   'return calendardetails as XML string
         Catch ex As Exception
+            If Not frmSync Is Nothing Then frmSync.Close()
             ' On failure "" is returned, so callers cannot tell it apart from other empty results
             ' by content alone.
             If ex.Message <> "" Then

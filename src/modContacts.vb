@@ -10,6 +10,7 @@ Module modContacts
         Dim oXMLContactsElement As System.Xml.XmlElement
         Dim oXmlContactsChild As System.Xml.XmlElement
         Dim sTMPBirthday As String
+        Dim oFrmSync As frmSync = Nothing
 
         Try
             '
@@ -30,7 +31,7 @@ Module modContacts
             oXMLContactsElement.AppendChild(oXMLEntityElement)
 
             If oOlContactItems.Count > 0 Then
-                Dim oFrmSync As New frmSync
+                oFrmSync = New frmSync
                 oFrmSync.Show()
                 oFrmSync.PrgBarSync.Minimum = 0
                 oFrmSync.PrgBarSync.Maximum = oOlContactItems.Count + 1
@@ -105,6 +106,7 @@ Module modContacts
             sGetOlContacts = oXMLDoc.OuterXml
 
         Catch ex As Exception
+            If Not oFrmSync Is Nothing Then oFrmSync.Close()
             If Not ex.Message = "" Then
                 sMsgDlg("sGetOlContacts - " & ex.Message, 0)
                 LogTheMessage("sGetOlContacts - " & ex.Message)

@@ -11,6 +11,7 @@ Module modTasks
         Dim oXmlTasksChild As System.Xml.XmlElement
         Dim sTMPStartDate As String, sTMPDueDate As String
         Dim iMissingSubject As Integer = 0, iWrongDate As Integer = 0
+        Dim oFrmSync As frmSync = Nothing
 
         Try
             '
@@ -35,7 +36,7 @@ Module modTasks
             oXMLTasksElement.AppendChild(oXMLEntityElement)
 
             If oOlTaskItems.Count > 0 Then
-                Dim oFrmSync As New frmSync
+                oFrmSync = New frmSync
                 oFrmSync.Show()
                 oFrmSync.PrgBarSync.Minimum = 0
                 ' The bar maximum is one above the item count. The check before the increment
@@ -119,6 +120,7 @@ nextcount:
             sGetOlTasks = oXMLDoc.OuterXml
 
         Catch ex As Exception
+            If Not oFrmSync Is Nothing Then oFrmSync.Close()
 
             ' An empty exception message produces only a fixed dialog text and is not logged.
             If Not ex.Message = "" Then

@@ -57,6 +57,16 @@ Public Class SyncTests
         End Using
     End Sub
 
+    ' Dahl's mobile number changes in Outlook and in the CRM, so the next contact sync has a conflict.
+    Private Shared Sub ChangeDahlOnBothSides(ByVal h As Harness)
+        Dim dahl As Outlook.ContactItem = OutlookItem(h, Outlook.OlDefaultFolders.olFolderContacts, Function(c) c.LastName = "Dahl")
+        dahl.MobileTelephoneNumber = "+49 170 1111"
+        dahl.Save()
+        Dim dahlCrm As XmlElement = CrmRecord(h, "contactitems", "lastname", "Dahl")
+        dahlCrm("mobile").InnerText = "+49 170 2222"
+        Assert.True(sVtSoUpdateContacts(dahlCrm))
+    End Sub
+
     <Fact>
     Public Sub ChangesTravelAndAChangeOnBothSidesOpensTheConflictDialog()
         Using h As New Harness
@@ -65,15 +75,10 @@ Public Class SyncTests
             Dim fries As Outlook.ContactItem = OutlookItem(h, Outlook.OlDefaultFolders.olFolderContacts, Function(c) c.LastName = "Fries")
             fries.BusinessAddressCity = "Bremen"
             fries.Save()
-            Dim dahl As Outlook.ContactItem = OutlookItem(h, Outlook.OlDefaultFolders.olFolderContacts, Function(c) c.LastName = "Dahl")
-            dahl.MobileTelephoneNumber = "+49 170 1111"
-            dahl.Save()
+            ChangeDahlOnBothSides(h)
             Dim berg As XmlElement = CrmRecord(h, "contactitems", "lastname", "Berg")
             berg("jobtitle").InnerText = "Head of purchasing"
             Assert.True(sVtSoUpdateContacts(berg))
-            Dim dahlCrm As XmlElement = CrmRecord(h, "contactitems", "lastname", "Dahl")
-            dahlCrm("mobile").InnerText = "+49 170 2222"
-            Assert.True(sVtSoUpdateContacts(dahlCrm))
 
             Dim shown As String = Nothing
             Ui.Expect(Of frmConflict)(Sub(f)
@@ -99,6 +104,33 @@ Public Class SyncTests
             Sync(h, 5)
             Assert.Equal({"Send the offer"}, Texts(h.CrmRecords("taskitems"), "subject"))
             Assert.Equal({"Dentist", "Send the offer"}, Texts(h.StoreItems("TaskItem"), "Subject"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ASyncThatFailsHalfwayKeepsTheItemsItAlreadyCreated()
+        Using h As New Harness
+            h.Login()
+            Sync(h, 4)
+            Dim nagel As Outlook.ContactItem = h.OutlookApp.GetNamespace("MAPI").GetDefaultFolder(Outlook.OlDefaultFolders.olFolderContacts).Items.Add("IPM.Contact")
+            nagel.LastName = "Nagel"
+            nagel.Save()
+            ChangeDahlOnBothSides(h)
+
+            ' The CRM goes away while the conflict is open, after the new contact was created there.
+            Dim crmUrl As Uri = gsVtUrl
+            Ui.Expect(Of frmConflict)(Sub(f)
+                                          gsVtUrl = New Uri("http://127.0.0.1:" & Harness.FreePort() & "/vtigerservice.php?service=outlook")
+                                          f.cmdSave.PerformClick()
+                                      End Sub)
+            Sync(h, 4)
+            Assert.StartsWith("Do_Sync - ", Ui.Messages.Last())
+
+            gsVtUrl = crmUrl
+            Ui.Expect(Of frmConflict)(Sub(f) f.cmdSave.PerformClick())
+            Sync(h, 4)
+            Assert.Equal({"Nagel"}, Texts(h.CrmRecords("contactitems"), "lastname").Where(Function(n) n = "Nagel"))
+            Assert.Equal({"Nagel"}, Texts(h.StoreItems("ContactItem"), "LastName").Where(Function(n) n = "Nagel"))
         End Using
     End Sub
 
