@@ -118,7 +118,7 @@ Friend Class frmAddMsg
         Try
             FlxGrdDtls1.Rows.Clear()
 
-            If Trim(txtAddress.Text) = CStr(1) Then
+            If Trim(txtAddress.Text) = "" Then
                 sMsgDlg(Add_Message3, 0)
                 Exit Sub
             End If

@@ -59,6 +59,7 @@ Public Class frmVAT
                         Dim result As System.Net.HttpWebResponse = _
                             CType(request.GetResponse, _
                             System.Net.HttpWebResponse)
+                        result.Close()
 
                         ' The browser page opens only after GetResponse returns. Error status
                         ' codes raise a WebException and go to the catch instead.
