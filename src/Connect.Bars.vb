@@ -40,9 +40,9 @@ Partial Public Class Connect
     ''' </summary>
     Private Sub AddToolbar()
         Dim toolBar As CommandBar = applicationObject.ActiveExplorer().CommandBars.Add(Connect_Bar1)
-        button_1 = AddButton(toolBar.Controls, Connect_Bar1, EmailIcon, Nothing)
-        AddHandler button_1.Click, AddressOf ButtonClick
-        button_1.Enabled = False
+        buttonEmail = AddButton(toolBar.Controls, Connect_Bar1, EmailIcon, Nothing)
+        AddHandler buttonEmail.Click, AddressOf ButtonClick
+        buttonEmail.Enabled = False
     End Sub
 
     Private Function AddButton(ByVal oControls As CommandBarControls, ByVal sCaption As String, ByVal oPicture As stdole.IPictureDisp, ByVal oMask As stdole.IPictureDisp) As CommandBarButton

@@ -143,7 +143,7 @@ Imports System.Runtime.InteropServices
         ' Disconnect
         LoggedIn = False
         buttonOne.Enabled = True
-        button_1.Enabled = False
+        buttonEmail.Enabled = False
         buttonThree.Enabled = False
         buttonFour.Enabled = False
         buttonFive.Enabled = False
@@ -188,8 +188,8 @@ Imports System.Runtime.InteropServices
     Private Sub RemoveMenubar()
     End Sub
     Private Sub ButtonClick(ByVal ctrl As Microsoft.Office.Core.CommandBarButton, ByRef Cancel As Boolean)
-        Dim frmDebug As New frmAddMsg
-        frmDebug.ShowDialog()
+        Dim frmAddMsgForm As New frmAddMsg
+        frmAddMsgForm.ShowDialog()
     End Sub
 
     ''' <summary>

@@ -87,7 +87,7 @@ Public Class frmLogin
 
                 Load_Data()
 
-                modvtigerUtils.button_1.Enabled = True
+                modvtigerUtils.buttonEmail.Enabled = True
                 buttonThree.Enabled = True
 
                 buttonFour.Enabled = True

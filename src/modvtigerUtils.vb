@@ -72,7 +72,7 @@ Module modvtigerUtils
     Public menuBar As Microsoft.Office.Core.CommandBar
     Public newMenuBar As Microsoft.Office.Core.CommandBarPopup
     Public buttonOne As Microsoft.Office.Core.CommandBarButton
-    Public button_1 As Microsoft.Office.Core.CommandBarButton
+    Public buttonEmail As Microsoft.Office.Core.CommandBarButton
     Public buttonThree As Microsoft.Office.Core.CommandBarButton
     Public buttonFour As Microsoft.Office.Core.CommandBarButton
     Public buttonFive As Microsoft.Office.Core.CommandBarButton
