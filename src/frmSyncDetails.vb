@@ -35,7 +35,7 @@ Friend Class frmSyncDetails
         mappingFile = map
     End Sub
 
-    Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Button1.Click
         ' Only asks the worker to stop. bPopListView sees the flag at its next element and returns
         ' early.
         BackgroundWorker1.CancelAsync()
@@ -44,11 +44,11 @@ Friend Class frmSyncDetails
 
     Public Sub frmSyncDetails_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Try
-            Dim lng_icon As String
+            Dim sLanguage As String
 
-            lng_icon = modRegistry.RegWertFrage("SOFTWARE\CRM Plugins\Outlook Plugin", "Language")
+            sLanguage = modRegistry.RegWertFrage("SOFTWARE\CRM Plugins\Outlook Plugin", "Language")
 
-            If lng_icon = "zh_si" Or lng_icon = "zh_tr" Then
+            If sLanguage = "zh_si" Or sLanguage = "zh_tr" Then
                 Me.Icon = My.Resources.quasarixC
             End If
 
@@ -174,8 +174,8 @@ Friend Class frmSyncDetails
         Dim strEMail As String
         Dim crmid As String
         Dim entryid As String
-        Dim datemod As String
-        Dim Vt_datemod As String
+        Dim Ol_Status As String
+        Dim Vt_Status As String
         Dim skip As String
         Dim strSubject As String
         Dim strStartDate As String
@@ -199,13 +199,13 @@ Friend Class frmSyncDetails
                 ' VTStatus block below run independently of each other.
                 entryid = xn.GetAttribute("entryid")
                 crmid = xn.GetAttribute("crmid")
-                datemod = xn.GetAttribute("OLStatus")
-                Vt_datemod = xn.GetAttribute("VTStatus")
+                Ol_Status = xn.GetAttribute("OLStatus")
+                Vt_Status = xn.GetAttribute("VTStatus")
                 skip = xn.GetAttribute("Skip")
 
                 ' Status values must match New, Mod or Del exactly after trimming. Any other
                 ' value, or an empty id, adds no row for this side.
-                If Trim(datemod) = "New" And Trim(entryid) <> "" Then
+                If Trim(Ol_Status) = "New" And Trim(entryid) <> "" Then
 
                     If modSync.gsSyncModule = "CONTACTSYNC" Then
 
@@ -267,7 +267,7 @@ Friend Class frmSyncDetails
 
                     End If
 
-                ElseIf Trim(datemod) = "Mod" And Trim(entryid) <> "" Then
+                ElseIf Trim(Ol_Status) = "Mod" And Trim(entryid) <> "" Then
                     If modSync.gsSyncModule = "CONTACTSYNC" Then
 
                         strFirstName = xn.SelectSingleNode("firstname").InnerText
@@ -320,7 +320,7 @@ Friend Class frmSyncDetails
 
                     End If
 
-                ElseIf Trim(datemod) = "Del" And Trim(entryid) <> "" Then
+                ElseIf Trim(Ol_Status) = "Del" And Trim(entryid) <> "" Then
                     If modSync.gsSyncModule = "CONTACTSYNC" Then
 
                         strFirstName = xn.SelectSingleNode("firstname").InnerText
@@ -377,7 +377,7 @@ Friend Class frmSyncDetails
                 End If
 
                 ' Same pattern for the CRM side, keyed by crmid. These rows go to FlxGrdOl.
-                If Trim(Vt_datemod) = "New" And Trim(crmid) <> "" Then
+                If Trim(Vt_Status) = "New" And Trim(crmid) <> "" Then
                     If modSync.gsSyncModule = "CONTACTSYNC" Then
 
                         strFirstName = xn.SelectSingleNode("firstname").InnerText
@@ -429,7 +429,7 @@ Friend Class frmSyncDetails
                         BackgroundWorker1.ReportProgress(16, rowstateobjects)
 
                     End If
-                ElseIf Trim(Vt_datemod) = "Mod" And Trim(crmid) <> "" Then
+                ElseIf Trim(Vt_Status) = "Mod" And Trim(crmid) <> "" Then
                     If modSync.gsSyncModule = "CONTACTSYNC" Then
 
                         strFirstName = xn.SelectSingleNode("firstname").InnerText
@@ -481,7 +481,7 @@ Friend Class frmSyncDetails
                         BackgroundWorker1.ReportProgress(17, rowstateobjects)
 
                     End If
-                ElseIf Trim(Vt_datemod) = "Del" And Trim(crmid) <> "" Then
+                ElseIf Trim(Vt_Status) = "Del" And Trim(crmid) <> "" Then
                     If modSync.gsSyncModule = "CONTACTSYNC" Then
 
                         strFirstName = xn.SelectSingleNode("firstname").InnerText
@@ -775,22 +775,22 @@ Friend Class frmSyncDetails
     ''' </summary>
     Private Sub BackgroundWorker1_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker1.ProgressChanged
         Try
-            Dim howerror As String = ""
+            Dim strStatus As String = ""
 
             Select Case e.ProgressPercentage
 
                 Case 1, 4, 7, 10, 13, 16
-                    howerror = modLang.SyncDtl_New
+                    strStatus = modLang.SyncDtl_New
                 Case 2, 5, 8, 11, 14, 17
-                    howerror = modLang.SyncDtl_Update
+                    strStatus = modLang.SyncDtl_Update
                 Case 3, 6, 9, 12, 15, 18
-                    howerror = modLang.SyncDtl_Delete
+                    strStatus = modLang.SyncDtl_Delete
 
             End Select
 
             Select Case e.ProgressPercentage
                 Case 10 To 12
-                    Me.FlxGrdOl.Rows.Add(New Object() {howerror, e.UserState(0) & " " & e.UserState(1), e.UserState(2), e.UserState(3), e.UserState(4)})
+                    Me.FlxGrdOl.Rows.Add(New Object() {strStatus, e.UserState(0) & " " & e.UserState(1), e.UserState(2), e.UserState(3), e.UserState(4)})
                     If e.UserState(5) = "True" Then
                         ' A Skip="True" already stored in the mapping file is replayed through the
                         ' toggle. The row then starts red with the ignore label, and hash_table
@@ -799,27 +799,27 @@ Friend Class frmSyncDetails
                         DoOlSelection(Me.FlxGrdOl.Rows.Count - 1)
                     End If
                 Case 13 To 15
-                    Me.FlxGrdOl.Rows.Add(New Object() {howerror, e.UserState(0), e.UserState(1), e.UserState(2), e.UserState(3)})
+                    Me.FlxGrdOl.Rows.Add(New Object() {strStatus, e.UserState(0), e.UserState(1), e.UserState(2), e.UserState(3)})
                     If e.UserState(4) = "True" Then
                         DoOlSelection(Me.FlxGrdOl.Rows.Count - 1)
                     End If
                 Case 16 To 18
-                    Me.FlxGrdOl.Rows.Add(New Object() {howerror, e.UserState(0), e.UserState(1), e.UserState(2), e.UserState(3)})
+                    Me.FlxGrdOl.Rows.Add(New Object() {strStatus, e.UserState(0), e.UserState(1), e.UserState(2), e.UserState(3)})
                     If e.UserState(4) = "True" Then
                         DoOlSelection(Me.FlxGrdOl.Rows.Count - 1)
                     End If
                 Case 1 To 3
-                    Me.FlxGrdVt.Rows.Add(New Object() {howerror, e.UserState(0) & " " & e.UserState(1), e.UserState(2), e.UserState(3), e.UserState(4)})
+                    Me.FlxGrdVt.Rows.Add(New Object() {strStatus, e.UserState(0) & " " & e.UserState(1), e.UserState(2), e.UserState(3), e.UserState(4)})
                     If e.UserState(5) = "True" Then
                         DoVtSelection(Me.FlxGrdVt.Rows.Count - 1)
                     End If
                 Case 4 To 6
-                    Me.FlxGrdVt.Rows.Add(New Object() {howerror, e.UserState(0), e.UserState(1), e.UserState(2), e.UserState(3)})
+                    Me.FlxGrdVt.Rows.Add(New Object() {strStatus, e.UserState(0), e.UserState(1), e.UserState(2), e.UserState(3)})
                     If e.UserState(4) = "True" Then
                         DoVtSelection(Me.FlxGrdVt.Rows.Count - 1)
                     End If
                 Case 7 To 9
-                    Me.FlxGrdVt.Rows.Add(New Object() {howerror, e.UserState(0), e.UserState(1), e.UserState(2), e.UserState(3)})
+                    Me.FlxGrdVt.Rows.Add(New Object() {strStatus, e.UserState(0), e.UserState(1), e.UserState(2), e.UserState(3)})
                     If e.UserState(4) = "True" Then
                         DoVtSelection(Me.FlxGrdVt.Rows.Count - 1)
                     End If
