@@ -9,9 +9,7 @@ Public Class ConvertImage
     End Sub
 
     Public Shared Function Convert(ByVal Image As Image) As stdole.IPictureDisp
-        Dim IDispImage As stdole.IPictureDisp
-        IDispImage = GetIPictureFromPicture(Image)
-        Return IDispImage
+        Return GetIPictureFromPicture(Image)
 
     End Function
 

@@ -30,9 +30,8 @@ Friend Class frmAddMsg
                             ' The folder exists only if at least one attachment without a content
                             ' id was saved for this mail.
                             If My.Computer.FileSystem.DirectoryExists(strAttFolder) And CheckBox1.Checked = True Then
-                                Dim sAttachmentsMsg As String = Add_LogM1
                                 For Attachment As Integer = 0 To My.Computer.FileSystem.GetFiles(strAttFolder).Count - 1
-                                    Dim rootLength As Integer = (strAttFolder).Length
+                                    Dim rootLength As Integer = strAttFolder.Length
                                     ' GetFiles returns full paths, so cutting off the folder
                                     ' length leaves the leading backslash. For example,
                                     ' "<Desktop>\crm-now Attachments\Mail1\report.pdf" becomes
@@ -50,7 +49,6 @@ Friend Class frmAddMsg
                                     FS.Close()
                                     bAddEmailAttachment(sContactId, relativePath, sAttachments, sFilesize, sAtt)
                                 Next
-                                sAttachmentsMsg = Add_LogM1
                             End If
                         LogTheMessage(Add_LogM2 & sContactId)
                     End If
@@ -184,10 +182,8 @@ Friend Class frmAddMsg
 
             'Check if valid Object is selected
             If IsReference(oOlApp.Explorers) Then
-                Dim iMsg As String = gMsg005
                 oOLE = oOlApp.ActiveExplorer()
                 If IsReference(oOLE) Then
-                    iMsg = gMsg006
                     oSel = oOLE.Selection
                     iCnt = 1
                     For Each oOlRef In oSel
@@ -200,7 +196,6 @@ Friend Class frmAddMsg
                                 ' also what goes into the subject node.
                                 oMailItem.Subject = "No Subject"
                             End If
-                            Dim iMsg2 As String = Add_LogM8
                             ' This must run before the XML node is built, because it sets gsDate
                             ' for this mail.
                             If sGetMailId(oMailItem) = False Then
@@ -227,9 +222,7 @@ Friend Class frmAddMsg
                                 txtMsg.Text += vbNewLine & sLine & vbNewLine & oMailItem.Body
                             End If
 
-                            Dim iMsg3 As String = Add_LogM9
                             'Get the Attachments
-                            dCtctAttch = New Dictionary(Of String, String)
                             dCtctAttch = bGetAttachments(oMailItem, iCnt)
                             If dCtctAttch Is Nothing Then
                                 Throw New System.Exception("")

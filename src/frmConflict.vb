@@ -127,8 +127,6 @@ Friend Class frmConflict
 
     Private Sub flxGrdConflict_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles flxGrdConflict.CellClick
         Try
-            Dim itmpindex As Integer
-            itmpindex = flxGrdConflict.CurrentRow.Index
             ' Column 0 holds the field label, not a value.
             If flxGrdConflict.CurrentCell.ColumnIndex <> 0 Then
                 If (flxGrdConflict.CurrentRow.Cells(1).Value <> "") And (flxGrdConflict.CurrentRow.Cells(2).Value <> "") Then

@@ -386,7 +386,6 @@ Module modLang
     ' Functions LANG
     '----------------------------------------------------------------------------------------
     Public Function getLangFilePath() As String
-        Dim answer As String
         Dim tmp As String = ""
 
         ' Each branch reads the Language value from the registry again, so the English fallback is
@@ -422,8 +421,7 @@ Module modLang
 
         ' Only a path is built here. Nothing in this function checks that the file exists; that is
         ' left to the reads in the loaders.
-        answer = tmp
-        Return answer
+        Return tmp
     End Function
     ''' <summary>
     ''' Loads the Login section into the Login_ fields. Returns True only when every read completed.
