@@ -235,7 +235,7 @@ Friend Class frmSyncStatus
                     ' An element from olFile cannot be appended to mappingFile directly because it
                     ' belongs to another XmlDocument. Reparsing its markup into a fragment creates
                     ' nodes owned by mappingFile.
-                    fragNode.InnerXml = outItem.OuterXml.ToString
+                    fragNode.InnerXml = outItem.OuterXml
                     mappingFile.FirstChild.SelectSingleNode(nodename1).AppendChild(fragNode)
                 Else
                     'Check for changes in Outlook items. Only check for changes in fields that are mapped
@@ -301,7 +301,7 @@ SkipItem:
                     ' when an Outlook item has the same content.
                     crmitem.SetAttribute("VTStatus", "New")
                     fragNode = mappingFile.CreateDocumentFragment()
-                    fragNode.InnerXml = crmitem.OuterXml.ToString
+                    fragNode.InnerXml = crmitem.OuterXml
                     mappingFile.FirstChild.SelectSingleNode(nodename1).AppendChild(fragNode)
                 Else
                     'Check for changes in vTiger items. Only check for changes in fields that are mapped
