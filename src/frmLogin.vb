@@ -62,16 +62,16 @@ Public Class frmLogin
                         SetPref("Auto", "False")
                     End If
 
-                    Dim x As modCrypt.Simple3Des = New modCrypt.Simple3Des("ENCRYPTION_KEY_PLACEHOLDER")
-                    Dim connectpw As String = x.EncryptData(txtVtigerPwd.Text)
+                    Dim oCrypt As modCrypt.Simple3Des = New modCrypt.Simple3Des("ENCRYPTION_KEY_PLACEHOLDER")
+                    Dim connectpw As String = oCrypt.EncryptData(txtVtigerPwd.Text)
 
                     SetPref("Password", connectpw)
                     SetPref("URL", txtVtigerUrl.Text)
                     SetPref("Proxy", gsVtProxy)
                     SetPref("PUser", gsVtPUser)
-                    SetPref("PPW", x.EncryptData(gsVtPPW))
+                    SetPref("PPW", oCrypt.EncryptData(gsVtPPW))
                     SetPref("HTUser", gsCredentialsUser)
-                    SetPref("HTPW", x.EncryptData(gsCredentialsPW))
+                    SetPref("HTPW", oCrypt.EncryptData(gsCredentialsPW))
 
                 Else
                     SetPref("Save", "False")
@@ -257,9 +257,9 @@ Public Class frmLogin
             InitPrefFile(modPref.pref_path)
 
             Dim pw As String = GetPref("Password")
-            Dim x As modCrypt.Simple3Des = New modCrypt.Simple3Des("ENCRYPTION_KEY_PLACEHOLDER")
+            Dim oCrypt As modCrypt.Simple3Des = New modCrypt.Simple3Des("ENCRYPTION_KEY_PLACEHOLDER")
 
-            Dim PlainTextPW As String = x.DecryptData(pw)
+            Dim PlainTextPW As String = oCrypt.DecryptData(pw)
 
             txtVtigerPwd.Text = PlainTextPW
 
@@ -267,9 +267,9 @@ Public Class frmLogin
 
             gsVtProxy = GetPref("Proxy")
             gsVtPUser = GetPref("PUser")
-            gsVtPPW = x.DecryptData(GetPref("PPW"))
+            gsVtPPW = oCrypt.DecryptData(GetPref("PPW"))
             gsCredentialsUser = GetPref("HTUser")
-            gsCredentialsPW = x.DecryptData(GetPref("HTPW"))
+            gsCredentialsPW = oCrypt.DecryptData(GetPref("HTPW"))
             Check1.CheckState = CheckState.Checked
             Check2.Checked = (GetPref("Auto") = "True")
         Catch ex As Exception

@@ -131,7 +131,7 @@ Friend Class frmSyncStatus
     ''' False on an empty CRM list or on any exception.
     ''' </summary>
     Private Function new_SyncMain(ByVal sSyncModule As String) As Boolean
-        Dim strContacts As String
+        Dim strVtItems As String
         Dim attr2Find As String
         Dim mapNode As Xml.XmlElement
         Dim fragNode As XML.XmlDocumentFragment
@@ -147,9 +147,9 @@ Friend Class frmSyncStatus
                     ' Only the CRM result is checked for an empty string. An empty Outlook string
                     ' makes LoadXml throw, and the catch returns False.
                     olFile.LoadXml(sGetOlContacts()) 'Gets all Outlook contacts in current folder
-                    strContacts = sGetvTigerContacts()
-                    If strContacts <> "" Then
-                        vtFile.LoadXml(strContacts) 'Gets all vTiger contacts
+                    strVtItems = sGetvTigerContacts()
+                    If strVtItems <> "" Then
+                        vtFile.LoadXml(strVtItems) 'Gets all vTiger contacts
                     Else
                         Return False
                     End If
@@ -161,9 +161,9 @@ Friend Class frmSyncStatus
 
                 Case "TASKSYNC"
                     olFile.LoadXml(sGetOlTasks()) 'Gets all Outlook tasks in current folder
-                    strContacts = sGetvTigerTasks()
-                    If strContacts <> "" Then
-                        vtFile.LoadXml(strContacts) 'Gets all vTiger tasks
+                    strVtItems = sGetvTigerTasks()
+                    If strVtItems <> "" Then
+                        vtFile.LoadXml(strVtItems) 'Gets all vTiger tasks
                     Else
                         Return False
                     End If
@@ -172,9 +172,9 @@ Friend Class frmSyncStatus
 
                 Case "CALENDARSYNC"
                     olFile.LoadXml(sGetOlCalendars()) 'Gets all Outlook calendar entries in current folder
-                    strContacts = sGetvTigerCalendars()
-                    If strContacts <> "" Then
-                        vtFile.LoadXml(strContacts) 'Gets all vTiger calendar entries
+                    strVtItems = sGetvTigerCalendars()
+                    If strVtItems <> "" Then
+                        vtFile.LoadXml(strVtItems) 'Gets all vTiger calendar entries
                     Else
                         Return False
                     End If
