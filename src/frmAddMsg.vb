@@ -292,12 +292,12 @@ Friend Class frmAddMsg
     End Sub
     Private Function sGetMailId(ByVal oMailItem As MailItem) As Boolean
         Try
-            Dim oCtctType As MAPIFolder
+            Dim oMailFolder As MAPIFolder
             If IsReference(oMailItem) Then
-                oCtctType = oMailItem.Parent
+                oMailFolder = oMailItem.Parent
                 ' Only these three exact folder names count as outgoing. Any other name takes the
                 ' received branch.
-                If oCtctType.Name = "OutBox" Or oCtctType.Name = "Sent Items" Or oCtctType.Name = "Drafts" Then
+                If oMailFolder.Name = "OutBox" Or oMailFolder.Name = "Sent Items" Or oMailFolder.Name = "Drafts" Then
                     ' Outlook collections start at 1. A mail without recipients throws here, which
                     ' makes the function return False.
                     gsMailId = oMailItem.Recipients(1).Address
