@@ -15,7 +15,7 @@ Friend Class frmSyncDetails
     ''' the Name1 text the row showed before the ignore label replaced it. A present key is what
     ''' marks a row as skipped. Both grids share this one table.
     ''' </summary>
-    Private hash_table As New Hashtable
+    Private skippedRows As New Hashtable
     ''' <summary>
     ''' Sets the direction of the next Button2 press: False skips all rows and True unskips them.
     ''' Single-row clicks do not change it.
@@ -669,16 +669,16 @@ Friend Class frmSyncDetails
     End Sub
 
     ''' <summary>
-    ''' Toggles skip for one FlxGrdOl row. If the row's CRMID is in hash_table, the row is skipped
+    ''' Toggles skip for one FlxGrdOl row. If the row's CRMID is in skippedRows, the row is skipped
     ''' now: Skip becomes False and the saved Name1 text comes back. Otherwise Skip becomes True,
     ''' the current Name1 text is saved and the ignore label is shown.
     ''' </summary>
     Private Sub DoOlSelection(ByVal row As Integer)
         Try
             Dim CRMID As String
-            Dim Subject As String
+            Dim sAction As String
             CRMID = FlxGrdOl.Rows(row).Cells("CRMID").Value
-            Subject = FlxGrdOl.Rows(row).Cells("Name1").Value
+            sAction = FlxGrdOl.Rows(row).Cells("Name1").Value
             ' The lookup takes the first sync_name element whose crmid matches, so a duplicate
             ' crmid only ever reaches the first one.
             Dim searchstring As String = sync_name & "[@crmid='" & CRMID & "']"
@@ -687,13 +687,13 @@ Friend Class frmSyncDetails
 
             ' SetAttribute runs before the table and the grid change. When no element matches, xn
             ' is Nothing, the call throws and the row stays exactly as it was.
-            If Not hash_table(CRMID) Is Nothing Then
+            If Not skippedRows(CRMID) Is Nothing Then
                 xn.SetAttribute("Skip", "False")
-                FlxGrdOl.Rows(row).Cells("Name1").Value = hash_table(CRMID)
-                hash_table.Remove(CRMID)
+                FlxGrdOl.Rows(row).Cells("Name1").Value = skippedRows(CRMID)
+                skippedRows.Remove(CRMID)
             Else
                 xn.SetAttribute("Skip", "True")
-                hash_table.Add(CRMID, Subject)
+                skippedRows.Add(CRMID, sAction)
                 FlxGrdOl.Rows(row).Cells("Name1").Value = modLang.SyncDtl_Ignore
             End If
             ' Colour flips on its own rather than from the skip state. It stays in step only
@@ -726,20 +726,20 @@ Friend Class frmSyncDetails
     Private Sub DoVtSelection(ByVal row As Integer)
         Try
             Dim entryid As String
-            Dim Subject As String
+            Dim sAction As String
             entryid = FlxGrdVt.Rows(row).Cells("EntryID").Value
-            Subject = FlxGrdVt.Rows(row).Cells("Name1").Value
+            sAction = FlxGrdVt.Rows(row).Cells("Name1").Value
             Dim searchstring As String = sync_name & "[@entryid='" & entryid & "']"
 
             Dim xn As System.Xml.XmlElement = CType(mappingFile.FirstChild.SelectSingleNode(sync_type).SelectSingleNode(searchstring), System.Xml.XmlElement)
 
-            If Not hash_table(entryid) Is Nothing Then
+            If Not skippedRows(entryid) Is Nothing Then
                 xn.SetAttribute("Skip", "False")
-                FlxGrdVt.Rows(row).Cells("Name1").Value = hash_table(entryid)
-                hash_table.Remove(entryid)
+                FlxGrdVt.Rows(row).Cells("Name1").Value = skippedRows(entryid)
+                skippedRows.Remove(entryid)
             Else
                 xn.SetAttribute("Skip", "True")
-                hash_table.Add(entryid, Subject)
+                skippedRows.Add(entryid, sAction)
                 FlxGrdVt.Rows(row).Cells("Name1").Value = modLang.SyncDtl_Ignore
             End If
             If FlxGrdVt.Rows(row).Cells("Name1").Style.ForeColor = Color.Red Then
@@ -793,7 +793,7 @@ Friend Class frmSyncDetails
                     Me.FlxGrdOl.Rows.Add(New Object() {strStatus, e.UserState(0) & " " & e.UserState(1), e.UserState(2), e.UserState(3), e.UserState(4)})
                     If e.UserState(5) = "True" Then
                         ' A Skip="True" already stored in the mapping file is replayed through the
-                        ' toggle. The row then starts red with the ignore label, and hash_table
+                        ' toggle. The row then starts red with the ignore label, and skippedRows
                         ' holds its original text. Rows.Count - 1 is the index of the last row
                         ' in the grid (Mono answers -1 to GetLastRow(None), .NET the last row).
                         DoOlSelection(Me.FlxGrdOl.Rows.Count - 1)
