@@ -751,16 +751,15 @@ SkipItem3:
                 form_Sync.PrgBarSync.Value += 1
             Next
             form_Sync.Close()
-
-            ' The file is saved once every pass has finished, or once one has failed, so the ids
-            ' and Sync marks set so far are kept and those items are not created again.
-            mappingFile.Save(pref_path & "\mapolcrm.xml")
         Catch ex As Exception
             form_Sync.Close()
-            mappingFile.Save(pref_path & "\mapolcrm.xml")
             sMsgDlg("Do_Sync - " & ex.Message, 0)
             LogTheMessage("Do_Sync - " & ex.Message)
         End Try
+
+        ' The file is saved once every pass has finished, or once one has failed, so the ids and
+        ' Sync marks set so far are kept and those items are not created again.
+        mappingFile.Save(pref_path & "\mapolcrm.xml")
     End Sub
 
     ''' <summary>
